@@ -1,12 +1,16 @@
 ''' <summary>
 ''' A status bar that shows a progress bar over the panel whose index is set in setProgressBar.
-''' The search and result windows write their texts to panel 0 and their progress to the bar.
+''' The search and result windows write their texts to panel 0 and their progress to the bar,
+''' also from their worker threads. As a Windows status bar does, it shows such changes on its
+''' own thread: under Mono a control that is repainted from two threads at once fails.
 ''' </summary>
 Public Class ExtendedStatusBar
     Inherits StatusBar
 
     Public progressBar As New ExtendedProgressBar
     Private progressPanelIndex As Integer = -1
+    Private panelList As New PanelCollection(Me)
+    Private refreshPosted As Boolean
 
     Public Property setProgressBar() As Integer
         Get
@@ -19,20 +23,87 @@ Public Class ExtendedStatusBar
         End Set
     End Property
 
-    Protected Overrides Sub OnResize(ByVal e As EventArgs)
-        MyBase.OnResize(e)
+    Public Shadows ReadOnly Property Panels() As PanelCollection
+        Get
+            Return panelList
+        End Get
+    End Property
+
+    ' Changes asked for from another thread meanwhile are all shown by one call on the bar's own
+    ' thread.
+    Public Overrides Sub Refresh()
+        If Me.InvokeRequired Then
+            If Not refreshPosted Then
+                refreshPosted = True
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Refresh))
+            End If
+        Else
+            refreshPosted = False
+            For Each panel As PanelText In panelList.texts
+                If panel.panel.Text <> panel.Text Then panel.panel.Text = panel.Text
+            Next
+            MyBase.Refresh()
+        End If
+    End Sub
+
+    Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
+        MyBase.OnLayout(e)
         PlaceProgressBar()
     End Sub
 
     ' Keeps the bar over its panel, which lies right of the panels before it.
     Private Sub PlaceProgressBar()
-        If progressPanelIndex < 0 Or progressPanelIndex >= Panels.Count Then Exit Sub
+        If progressPanelIndex < 0 Or progressPanelIndex >= MyBase.Panels.Count Then Exit Sub
         Dim left As Integer = 0
         For i As Integer = 0 To progressPanelIndex - 1
-            left = left + Panels(i).Width
+            left = left + MyBase.Panels(i).Width
         Next
-        progressBar.SetBounds(left + 2, 2, Panels(progressPanelIndex).Width - 4, Me.Height - 4)
+        progressBar.SetBounds(left + 2, 2, MyBase.Panels(progressPanelIndex).Width - 4, Me.Height - 4)
     End Sub
+
+    ''' <summary>
+    ''' The bar's panels as the forms use them: Add, and the Text of each.
+    ''' </summary>
+    Public Class PanelCollection
+        Private owner As ExtendedStatusBar
+        Friend texts As New ArrayList
+
+        Friend Sub New(ByVal owner As ExtendedStatusBar)
+            Me.owner = owner
+        End Sub
+
+        Public Sub Add(ByVal panel As StatusBarPanel)
+            DirectCast(owner, StatusBar).Panels.Add(panel)
+            texts.Add(New PanelText(owner, panel))
+        End Sub
+
+        Default Public ReadOnly Property Item(ByVal index As Integer) As PanelText
+            Get
+                Return CType(texts(index), PanelText)
+            End Get
+        End Property
+    End Class
+
+    Public Class PanelText
+        Private owner As ExtendedStatusBar
+        Friend panel As StatusBarPanel
+        Private panelText As String = ""
+
+        Friend Sub New(ByVal owner As ExtendedStatusBar, ByVal panel As StatusBarPanel)
+            Me.owner = owner
+            Me.panel = panel
+        End Sub
+
+        Public Property Text() As String
+            Get
+                Return panelText
+            End Get
+            Set(ByVal value As String)
+                panelText = value
+                owner.Refresh()
+            End Set
+        End Property
+    End Class
 
 End Class
 
@@ -54,7 +125,7 @@ Public Class ExtendedProgressBar
         End Get
         Set(ByVal value As Integer)
             barValue = value
-            Me.Invalidate()
+            Repaint()
         End Set
     End Property
 
@@ -64,13 +135,27 @@ Public Class ExtendedProgressBar
         End Get
         Set(ByVal value As Color)
             barColor = value
-            Me.Invalidate()
+            Repaint()
         End Set
     End Property
 
     ' One step a call: the checksum pass calls it once per file, with Maximum = number of files.
     Public Sub PerformStep()
         If barValue < Maximum Then Value = barValue + 1
+    End Sub
+
+    ' Painting now is left to the status bar's own thread when called from another.
+    Public Shadows Sub Update()
+        If Not Me.InvokeRequired Then MyBase.Update()
+    End Sub
+
+    ' The status bar repaints the bar with itself, on its own thread.
+    Private Sub Repaint()
+        If Me.Parent Is Nothing Then
+            Me.Invalidate()
+        Else
+            Me.Parent.Refresh()
+        End If
     End Sub
 
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)

@@ -407,12 +407,9 @@ Public Class frmList
             ' Both flags are reset so an answer from an earlier move is not reused.
             Me.myFBDAnswered = False
             Me.myFBDResultOK = False
-            ' FolderBrowserDialog needs an STA thread. This thread polls every 100 ms until
-            ' getFolder sets myFBDAnswered.
-            Dim thrFBD As New Thread(AddressOf Me.getFolder)
-            ' The apartment state must be STA before ShowDialog is called
-            thrFBD.SetApartmentState(System.Threading.ApartmentState.STA)
-            thrFBD.Start()
+            ' FolderBrowserDialog needs an STA thread: getFolder runs on the UI thread. This thread
+            ' polls every 100 ms until getFolder sets myFBDAnswered.
+            Me.Invoke(New MethodInvoker(AddressOf Me.getFolder))
             While Not Me.myFBDAnswered
                 Thread.Sleep(100)
             End While
@@ -470,7 +467,7 @@ Public Class frmList
     End Sub
 
     ''' <summary>
-    ''' Runs on the STA thread started by MoveTheFiles. It must set myFBDAnswered on every path, or
+    ''' Runs on the UI thread, called by MoveTheFiles. It must set myFBDAnswered on every path, or
     ''' MoveTheFiles waits forever. The result fields are written before that flag.
     ''' </summary>
     Public Sub getFolder()

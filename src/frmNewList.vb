@@ -291,7 +291,7 @@ Public Class frmNewList
         ' "C:\Data\". Without the backslash, "C:" names the current directory on that drive, not
         ' its root.
         Dim sPath As String = oParent.FullPath + "\"
-        sPath = sPath.TrimStart(CChar("\"))  ' Remove any leading "\"
+        sPath = sPath.TrimStart(CChar("\")).Replace("/\", "/")  ' Remove any leading "\", and the "\" after a "/" drive
 
         ' now, get the directory info
         dirInfo = New DirectoryInfo(sPath)
@@ -385,7 +385,7 @@ Public Class frmNewList
             MessageBox.Show(Me, sMessage, sTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         Else
-            strTempDir = strTempDir.TrimStart(CChar("\"))  ' Remove any leading "\"
+            strTempDir = strTempDir.TrimStart(CChar("\")).Replace("/\", "/")  ' Remove any leading "\", and the "\" after a "/" drive
 
             ' Check that the same folder is not being reselected
 
@@ -473,7 +473,7 @@ Public Class frmNewList
             MessageBox.Show(Me, sMessage, sTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         Else
-            strTempDir = strTempDir.TrimStart(CChar("\"))  ' Remove any leading "\"
+            strTempDir = strTempDir.TrimStart(CChar("\")).Replace("/\", "/")  ' Remove any leading "\", and the "\" after a "/" drive
 
             ' Check that the same folder is not being reselected
 
@@ -667,11 +667,11 @@ Public Class frmNewList
             sbNewList.Panels(0).Text = ""
             sbNewList.ShowPanels = False
 
-            Me.Hide()
+            Me.Invoke(New MethodInvoker(AddressOf Me.Hide))
 
-            ' ShowDialog runs on the worker thread, so this thread blocks here until the list form
-            ' is closed.
-            frmListFrame.ShowDialog()
+            ' ShowDialog runs on the UI thread, and this worker thread blocks here until the list
+            ' form is closed.
+            Me.Invoke(New MethodInvoker(AddressOf frmListFrame.ShowDialog))
         End If
 
     End Sub
@@ -714,7 +714,7 @@ Public Class frmNewList
                 Exit For
             End If
 
-            currentDirectoryInfo = New DirectoryInfo(lsvItem.Text)
+            currentDirectoryInfo = New DirectoryInfo(lsvItem.Text.TrimEnd)
             ' lsvItem contains a top-level dir
             ' Here we only deal with first level files, the directory add occurs here.
             For Each currentFileInfo In currentDirectoryInfo.GetFiles
@@ -877,7 +877,7 @@ Public Class frmNewList
                 Exit For
             End If
 
-            currentDirectoryInfo = New DirectoryInfo(lsvItem.Text)
+            currentDirectoryInfo = New DirectoryInfo(lsvItem.Text.TrimEnd)
             ' lsvItem contains a top-level dir
             ' Here we only deal with first level files
             For Each currentFileInfo In currentDirectoryInfo.GetFiles
