@@ -574,7 +574,7 @@ Public Class frmNewList
             MessageBox.Show(Me, sMessage, sTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         Else
-            For Each lsvItem In lvwDirectories.Items
+            For Each lsvItem In New ArrayList(lvwDirectories.Items)  ' A copy, as the loop removes from the list
                 lvwDirectories.Items.RemoveAt(0)
             Next
         End If
