@@ -59,11 +59,8 @@ Friend Module FormDriver
                     For Each form As Form In New ArrayList(Application.OpenForms)
                         If form.Modal And form.Visible And Not seen.Contains(form) Then
                             seen.Add(form)
-                            If form.InvokeRequired Then
-                                form.BeginInvoke(handle, form)
-                            Else
-                                handle(form)
-                            End If
+                            ' Posted, so that the timer ticks again while answer pumps messages.
+                            form.BeginInvoke(handle, form)
                         End If
                     Next
                 End Sub
