@@ -21,10 +21,10 @@ Public Class SearchWindowTests
     Private Sub SelectFolder(ByVal folder As String)
         Dim node As TreeNode = search.trvDirectory.Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "/")
         For Each part As String In folder.Split({"/"c}, StringSplitOptions.RemoveEmptyEntries)
-            node.Expand()
+            Assert.Empty(Drive(AddressOf node.Expand))
             node = node.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = part)
         Next
-        search.trvDirectory.SelectedNode = node
+        Assert.Empty(Drive(Sub() search.trvDirectory.SelectedNode = node))
     End Sub
 
     ' The listed folders as paths, with the search kind: 0 alone, 1 with all below it.
