@@ -66,7 +66,7 @@ Public Class ExtendedStatusBar
     ''' </summary>
     Public Class PanelCollection
         Private owner As ExtendedStatusBar
-        Friend texts As New ArrayList
+        Friend texts As New List(Of PanelText)
 
         Friend Sub New(ByVal owner As ExtendedStatusBar)
             Me.owner = owner
@@ -79,7 +79,7 @@ Public Class ExtendedStatusBar
 
         Default Public ReadOnly Property Item(ByVal index As Integer) As PanelText
             Get
-                Return CType(texts(index), PanelText)
+                Return texts(index)
             End Get
         End Property
     End Class
