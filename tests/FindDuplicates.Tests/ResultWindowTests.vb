@@ -55,16 +55,17 @@ Public Class ResultWindowTests
     ' Each group of rows as kind and tick, in the order shown; the biggest of a mixed-size group
     ' and its smaller ones in any order.
     Private Shared Function TickMarks(ByVal list As frmList) As String()
-        Dim rows As String() = list.lvwListDuplicates.Items.Cast(Of ListViewItem)().Select(
-            Function(row) If(row.Text = "", "", row.SubItems(4).Text & If(row.Checked, "x", "-"))).ToArray()
-        Return String.Join("|", rows).Split({"||"}, StringSplitOptions.None).Select(
-            Function(group) If(group.Contains("DL"), String.Join("|", group.Split("|"c).OrderBy(Function(row) row)), group)).OrderBy(Function(group) group).ToArray()
+        Return Groups(list.lvwListDuplicates.Items.Cast(Of ListViewItem)().Select(
+            Function(row) If(row.Text = "", "", row.SubItems(4).Text & If(row.Checked, "x", "-"))).ToArray(),
+            Function(group) Not group.Contains("DL"))
     End Function
 
-    ' The groups in the order shown, each sorted, as the order of groups follows their hashes.
-    Private Shared Function Groups(ByVal rows As String()) As String()
+    ' The groups, as the order of groups follows their hashes; the rows of each sorted unless
+    ' inOrder holds for it.
+    Private Shared Function Groups(ByVal rows As String(), Optional ByVal inOrder As Func(Of String, Boolean) = Nothing) As String()
         Return String.Join("|", rows).Split({"||"}, StringSplitOptions.None).Select(
-            Function(group) String.Join("|", group.Split("|"c).OrderBy(Function(row) row))).OrderBy(Function(group) group).ToArray()
+            Function(group) If(inOrder IsNot Nothing AndAlso inOrder(group), group,
+                               String.Join("|", group.Split("|"c).OrderBy(Function(row) row)))).OrderBy(Function(group) group).ToArray()
     End Function
 
     <Fact>
