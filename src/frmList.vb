@@ -263,6 +263,7 @@ Public Class frmList
             End If
             arrTrueDuplicateTotalPointer = 0
 
+            Me.lvwListDuplicates.BeginUpdate()
             While arrTrueDuplicateTotalPointer < arrTrueDuplicatesTotal.Length
                 inline = arrTrueDuplicatesTotal(arrTrueDuplicateTotalPointer)
                 nameSplit = inline.Split(fieldDelimiter)
@@ -297,6 +298,7 @@ Public Class frmList
                 Me.lvwDuplicateItem.SubItems.Add(CStr(arrTrueDuplicateTotalPointer))
                 arrTrueDuplicateTotalPointer += 1
             End While
+            Me.lvwListDuplicates.EndUpdate()
         End If
     End Sub
 
