@@ -359,11 +359,11 @@ Public Class frmList
     End Sub
 
     ''' <summary>
-    ''' MoveTheFiles blocks while it waits for the folder dialog, so it runs on its own thread.
+    ''' MoveTheFiles uses the list view, the status bar and message boxes, so it runs on the UI
+    ''' thread.
     ''' </summary>
     Private Sub cmiMoveFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmiMoveFile.Click
-        Dim thrMoveFiles As New Thread(AddressOf Me.MoveTheFiles)
-        thrMoveFiles.Start()
+        Me.MoveTheFiles()
     End Sub
 
     ''' <summary>
@@ -390,7 +390,7 @@ Public Class frmList
         End If
         For Each Me.listViewItem In Me.lvwListDuplicates.Items
             If listViewItem.SubItems(0).Text.Length > 1 Then
-                If listViewItem.Selected Then
+                If listViewItem.Checked Then
                     Me.fileName = listViewItem.SubItems(0).Text
                     Dim thisPath As String = listViewItem.SubItems(2).Text.ToString
                     originalFullPath = thisPath & "\" & fileName
@@ -409,8 +409,8 @@ Public Class frmList
             ' Both flags are reset so an answer from an earlier move is not reused.
             Me.myFBDAnswered = False
             Me.myFBDResultOK = False
-            ' FolderBrowserDialog needs an STA thread: getFolder runs on the UI thread. This thread
-            ' polls every 100 ms until getFolder sets myFBDAnswered.
+            ' FolderBrowserDialog needs an STA thread: getFolder runs on the UI thread, and has set
+            ' myFBDAnswered by the time Invoke returns, so the poll below ends at once.
             Me.Invoke(New MethodInvoker(AddressOf Me.getFolder))
             While Not Me.myFBDAnswered
                 Thread.Sleep(100)
@@ -446,9 +446,9 @@ Public Class frmList
                                         End If
                                     End While
                                 End If
-                                Me.movingPicturesCounter += 1
-                                Me.sbList.Panels(0).Text = "Moving file " & Me.movingPicturesCounter.ToString
+                                Me.sbList.Panels(0).Text = "Moving file " & (Me.movingPicturesCounter + 1).ToString
                                 File.Move(originalFullPath, Me.destinationFullPath)
+                                Me.movingPicturesCounter += 1
                             Catch ex As Exception
                                 Dim message As String = "Can't move file " & fileName & " - System Message :" & ex.Message
                                 Dim caption As String = "User action"
@@ -457,10 +457,10 @@ Public Class frmList
                         End If
                     End If
                 Next
-                If checkCount = 1 Then
+                If checkCount = 1 And Me.movingPicturesCounter = 1 Then
                     Me.sbList.Panels(0).Text = Me.fileName & " moved to " & Me.destinationPathName
                 Else
-                    Me.sbList.Panels(0).Text = checkCount.ToString & " files moved to " & Me.destinationPathName
+                    Me.sbList.Panels(0).Text = Me.movingPicturesCounter.ToString & " files moved to " & Me.destinationPathName
                 End If
 
             End If

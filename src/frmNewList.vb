@@ -148,6 +148,7 @@ Public Class frmNewList
     ''' </summary>
     Public ContinueProcessing As Boolean        ' Will be modified by the cancel button
     Public frmListFrame As frmList
+    Dim listThread As Thread                    ' The run started by Create list
 
 
 #End Region
@@ -406,17 +407,17 @@ Public Class frmNewList
             Dim matched As Boolean
             separators = temps.ToCharArray
 
-            ' split along "/\" separator.
+            ' split along "/\" separator, with no empty part for a drive root's "\" or "/".
 
             Erase TempSplit
-            TempSplit = strTempDir.Split(separators)
+            TempSplit = strTempDir.Split(separators, StringSplitOptions.RemoveEmptyEntries)
 
             For Each lsvItem In lvwDirectories.Items
                 matched = True
                 strLvwDir = lsvItem.Text.trimend
                 Dim nameSplit() As String = Nothing
                 ' Split the entry into its fields
-                nameSplit = strLvwDir.Split(separators)
+                nameSplit = strLvwDir.Split(separators, StringSplitOptions.RemoveEmptyEntries)
 
                 ' Only recursive entries (image 1) that are ancestors of the new path block it:
                 ' the new path must have more parts and share all of the entry's parts. Example:
@@ -492,9 +493,9 @@ Public Class frmNewList
             Dim tempLength As Integer
             Dim matched As Boolean
 
-            ' split along "/\" separator.
+            ' split along "/\" separator, with no empty part for a drive root's "\" or "/".
             Erase TempSplit
-            TempSplit = strTempDir.Split(separators)
+            TempSplit = strTempDir.Split(separators, StringSplitOptions.RemoveEmptyEntries)
 
             For Each lsvItem In lvwDirectories.Items
                 ' Only recursive entries are checked. Comparing over the shorter split rejects the
@@ -506,7 +507,7 @@ Public Class frmNewList
                     strLvwDir = lsvItem.Text.trimend
                     Dim nameSplit() As String = Nothing
                     ' Split the entry into its fields
-                    nameSplit = strLvwDir.Split(separators)
+                    nameSplit = strLvwDir.Split(separators, StringSplitOptions.RemoveEmptyEntries)
 
                     ' Determine the shorter array and traverse both
                     If TempSplit.Length < nameSplit.Length Then
@@ -582,12 +583,14 @@ Public Class frmNewList
     End Sub
 
     Private Sub btnCreateList_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCreateList.Click
+        ' The passes share this form's fields, so a click while a run is active does nothing.
+        If listThread IsNot Nothing AndAlso listThread.IsAlive Then Exit Sub
         ContinueProcessing = True
-        ' Each click starts a new foreground thread, and the process stays alive until it returns.
+        ' Each run gets a new foreground thread, and the process stays alive until it returns.
         ' With ShowDialog at its end, that is only once the list form closes. ContinueProcessing
         ' is set before the start, so a cancel from an earlier run does not stop this one.
-        Dim thread As New Thread(New ThreadStart(AddressOf createWCFList))
-        thread.Start()
+        listThread = New Thread(New ThreadStart(AddressOf createWCFList))
+        listThread.Start()
     End Sub
 
     Private Sub createWCFList()
@@ -609,34 +612,43 @@ Public Class frmNewList
         ChecksumsRequested = True
         DuplicateCheckRequested = True
 
-        ' Pass 1: create lists of directories and files
-        CountFiles()
-        ' Pass 2: create lists of MD5 hashes for each file 
-        nameOfOpenedFile = "New filelist"
-        frmListFrame.Text = "New filelist"
+        Try
+            ' Pass 1: create lists of directories and files
+            CountFiles()
+            ' Pass 2: create lists of MD5 hashes for each file 
+            nameOfOpenedFile = "New filelist"
+            frmListFrame.Text = "New filelist"
 
-        If ChecksumsRequested Then
-            CalculateChecksums()
-            frmListFrame.GetMainArrays()
+            If ChecksumsRequested Then
+                CalculateChecksums()
+                frmListFrame.GetMainArrays()
 
-            ' Skip the duplicate check if process cancelled
-            If ContinueProcessing Then
-                If DuplicateCheckRequested Then
-                    ' Pass 3a: Create a sorted view of the files
-                    Array.Sort(Of String, String)(arrMD5, arrFile)
+                ' Skip the duplicate check if process cancelled
+                If ContinueProcessing Then
+                    If DuplicateCheckRequested Then
+                        ' Pass 3a: Create a sorted view of the files
+                        Array.Sort(Of String, String)(arrMD5, arrFile)
 
-                    ' Pass 3b: Check on first level with first 250kb md5hashes for big files
-                    LookForBigDuplicates()
-                    ' Pass 3c: Check on first level with md5hashes for small files
-                    LookForSmallDuplicates()
-                    ' Pass 3d: Hand the true duplicates over to the list form
-                    frmListFrame.GetTrueDuplicatesTotalArray()
+                        ' Pass 3b: Check on first level with first 250kb md5hashes for big files
+                        LookForBigDuplicates()
+                        ' Pass 3c: Check on first level with md5hashes for small files
+                        LookForSmallDuplicates()
+                        ' Pass 3d: Hand the true duplicates over to the list form
+                        frmListFrame.GetTrueDuplicatesTotalArray()
+                    End If
                 End If
-            End If
 
-        Else ' But even if no checksum has been chosen, get main arrays.
-            frmListFrame.GetMainArrays()
-        End If
+            Else ' But even if no checksum has been chosen, get main arrays.
+                frmListFrame.GetMainArrays()
+            End If
+        Catch ex As Exception
+            ' A folder that cannot be read or a file that cannot be opened ends the run as a
+            ' cancel does, with the reason shown.
+            ContinueProcessing = False
+            Dim sMessage As String = "Can't create list - System Message :" & ex.Message
+            Dim sTitle As String = "Access problem"
+            MessageBox.Show(Me, sMessage, sTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
 
         ' Exit function if process cancelled
         If Not ContinueProcessing Then

@@ -78,7 +78,7 @@ Module modSettings
                 s1 = LInput(FileNo, "Error - Cannot read another line from file ")
                 ' A name with no matching control gives Nothing, and SetProperty ignores Nothing.
                 obj = flOptions(s1)
-                s2 = LInput(FileNo, "Error - Cannot read another line from file ")
+                s2 = LInput(FileNo, "Error - Cannot read another line from file ").Replace(vbFormFeed, vbCr).Replace(vbVerticalTab, vbLf)
                 SetProperty(obj, s2)
             Catch ex As Exception
                 ' The file is closed before rethrowing, so a failed load does not leave the shared
@@ -139,9 +139,12 @@ Module modSettings
         If FileNo = -1 Then
             Throw New Exception("File - " & File & " cannot be opened for writing!")
         End If
-        modSettings.BuildHashTable(Cntl)
-        modSettings.SaveControls(Cntl)
-        FClose(FileNo)
+        Try
+            modSettings.BuildHashTable(Cntl)
+            modSettings.SaveControls(Cntl)
+        Finally
+            FClose(FileNo)
+        End Try
     End Sub
     Public Sub Setcurrentpath(ByVal cPath As String)
         currentPath = cPath
@@ -151,9 +154,12 @@ Module modSettings
         If FileNo = -1 Then
             Throw New Exception("File - " & File & " cannot be opened for reading!")
         End If
-        modSettings.BuildHashTable(Cntl)
-        modSettings.LoadControls(Cntl)
-        FClose(FileNo)
+        Try
+            modSettings.BuildHashTable(Cntl)
+            modSettings.LoadControls(Cntl)
+        Finally
+            FClose(FileNo)
+        End Try
     End Sub
     Public Sub LoadSettingsFromFile(ByVal Cntl As Control, ByVal File As String)
         FileNo = FOpen(File, OpenMode.Input)
@@ -167,7 +173,9 @@ Module modSettings
     End Sub
     Private Sub RSet(ByVal Key As String, ByVal Value As String)
         Print(FileNo, Key & vbCrLf)
-        Print(FileNo, Value & vbCrLf)
+        ' A line break in a value is written as a form feed (CR) or vertical tab (LF), so that
+        ' every value stays on one line; LoadControls turns them back.
+        Print(FileNo, Value.Replace(vbCr, vbFormFeed).Replace(vbLf, vbVerticalTab) & vbCrLf)
     End Sub
     Public Function FOpen(ByVal File As String, Optional ByVal Mode As OpenMode = OpenMode.Input) As Integer
         Dim FileNum As Integer

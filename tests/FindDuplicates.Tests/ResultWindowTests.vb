@@ -160,8 +160,8 @@ Public Class ResultWindowTests
         Dim messages As List(Of String) = Search(
             Sub(list)
                 list.cmiDuplicates.PerformClick()
+                ' The move runs on the UI thread, so it is done when the click returns.
                 list.cmiMoveFile.PerformClick()
-                PumpUntil(Function() list.sbList.Panels(0).Text.Contains(" moved to "))
                 status = list.sbList.Panels(0).Text
             End Sub,
             Sub(dialog)

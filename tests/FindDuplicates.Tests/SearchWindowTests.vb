@@ -1,3 +1,5 @@
+Imports System.Reflection
+Imports System.Threading
 Imports FindDuplicates
 
 Public Class SearchWindowTests
@@ -76,6 +78,13 @@ Public Class SearchWindowTests
         SelectFolder(photos)
         Assert.Equal({"Overlapping directories selected"}, Click(search.btnSelectOne))
         Assert.Equal({root & " 1"}, Listed())
+
+        ' The drive root with all below it holds every folder.
+        search.lvwDirectories.Items.Clear()
+        SelectFolder("/")
+        Click(search.btnSelectRecursive)
+        SelectFolder(photos)
+        Assert.Equal({"Overlapping directories selected"}, Click(search.btnSelectOne))
     End Sub
 
     <Fact>
@@ -88,6 +97,8 @@ Public Class SearchWindowTests
         Assert.Equal({"Directory already selected"}, Click(search.btnSelectRecursive))
 
         SelectFolder(root)
+        Assert.Equal({"Overlapping directories selected"}, Click(search.btnSelectRecursive))
+        SelectFolder("/")
         Assert.Equal({"Overlapping directories selected"}, Click(search.btnSelectRecursive))
         Assert.Equal({photos & " 1"}, Listed())
     End Sub
@@ -148,21 +159,46 @@ Public Class SearchWindowTests
         WriteFile(Path.Combine(root, "unique.txt"), RandomBytes(100, 2))
         Dim searchShown As Boolean = True
         Dim rows As String() = Nothing
+        Dim windows As Integer = 0
+        Dim run As FieldInfo = GetType(frmNewList).GetField("listThread", BindingFlags.NonPublic Or BindingFlags.Instance)
         search.lvwDirectories.Items.Add(root & "      ", 1)
 
-        Dim messages As List(Of String) = Drive(AddressOf search.btnCreateList.PerformClick,
-            Function(m) rows IsNot Nothing,
+        ' A second click while the run is active starts no second run.
+        Dim messages As List(Of String) = Drive(
+            Sub()
+                search.btnCreateList.PerformClick()
+                search.btnCreateList.PerformClick()
+            End Sub,
+            Function(m) rows IsNot Nothing AndAlso Not DirectCast(run.GetValue(search), Thread).IsAlive,
             Sub(form)
                 Dim list As frmList = DirectCast(form, frmList)
+                windows += 1
                 searchShown = search.Visible
                 rows = list.lvwListDuplicates.Items.Cast(Of ListViewItem)().Select(Function(r) r.Text).ToArray()
                 list.miListClose.PerformClick()
             End Sub)
 
         Assert.Empty(messages)
+        Assert.Equal(1, windows)
         Assert.False(searchShown)
         Assert.Equal({"a.txt", "a.txt"}, rows)
         Assert.Equal(Color.Yellow, search.sbNewList.progressBar.BarColor1)
+    End Sub
+
+    <Fact>
+    Public Sub CreateListReportsAFileItCannotOpenAndEndsAsCancelled()
+        WriteFile(Path.Combine(root, "sub", "a.txt"), RandomBytes(100, 1))
+        search.lvwDirectories.Items.Add(root, 1)
+        Dim resultShown As Boolean = False
+
+        Using locked As New FileStream(Path.Combine(root, "sub", "a.txt"), FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Dim messages As List(Of String) = Drive(AddressOf search.btnCreateList.PerformClick,
+                Function(m) search.sbNewList.Panels(0).Text = "List cancelled",
+                Sub(form) resultShown = True)
+
+            Assert.StartsWith("Can't create list - System Message :", Assert.Single(messages))
+        End Using
+        Assert.False(resultShown)
     End Sub
 
     <Fact>

@@ -46,6 +46,16 @@ Public Class SettingsTests
             ChangeAll(form)
             LoadSettingsFromFile(form, "settings.txt")
             Assert.Equal({"Alice", "note", "True", "False"}, {"txtName", "lblNote", "rdoOn", "chkAll"}.Select(Function(n) Value(form, n)))
+
+            ' Line breaks in a value keep the pairs after it in place.
+            Dim box As TextBox = DirectCast(form.Controls.Find("txtName", True)(0), TextBox)
+            box.Multiline = True
+            box.Text = "Alice" & vbCrLf & "Smith" & vbLf
+            Dim text As String = box.Text
+            SaveSettings(form, "settings.txt")
+            ChangeAll(form)
+            LoadSettings(form, "settings.txt")
+            Assert.Equal({text, "note", "True", "False"}, {"txtName", "lblNote", "rdoOn", "chkAll"}.Select(Function(n) Value(form, n)))
         End Using
         Directory.Delete(folder, True)
     End Sub
