@@ -409,12 +409,9 @@ Public Class frmList
             ' Both flags are reset so an answer from an earlier move is not reused.
             Me.myFBDAnswered = False
             Me.myFBDResultOK = False
-            ' FolderBrowserDialog needs an STA thread: getFolder runs on the UI thread, and has set
-            ' myFBDAnswered by the time Invoke returns, so the poll below ends at once.
-            Me.Invoke(New MethodInvoker(AddressOf Me.getFolder))
-            While Not Me.myFBDAnswered
-                Thread.Sleep(100)
-            End While
+            ' FolderBrowserDialog needs an STA thread; this runs on the UI thread, and getFolder
+            ' returns once the dialog is answered.
+            Me.getFolder()
 
             If Me.myFBDResultOK Then
                 Me.destinationPathName = Me.FBDSelectedPath
@@ -469,8 +466,8 @@ Public Class frmList
     End Sub
 
     ''' <summary>
-    ''' Runs on the UI thread, called by MoveTheFiles. It must set myFBDAnswered on every path, or
-    ''' MoveTheFiles waits forever. The result fields are written before that flag.
+    ''' Runs on the UI thread, called by MoveTheFiles. The result fields are written before
+    ''' myFBDAnswered.
     ''' </summary>
     Public Sub getFolder()
 
