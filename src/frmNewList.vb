@@ -713,7 +713,6 @@ Public Class frmNewList
 
         Dim currentFileInfo As FileInfo                 ' Declare the current file
         Dim currentDirectoryInfo As DirectoryInfo       ' Declare the current dir
-        Dim directoryArray() As DirectoryInfo           ' Declare the current dir
 
 
         ' ===================================================================================
@@ -794,7 +793,7 @@ Public Class frmNewList
 
     End Sub
 
-    Private Function RecurseCountFiles(ByVal dirInfo As DirectoryInfo, ByVal dirLevel As Integer)
+    Private Sub RecurseCountFiles(ByVal dirInfo As DirectoryInfo, ByVal dirLevel As Integer)
         ' searches a directory infoobject for files and adds them to the file array
         ' and then searches for dirs to call itself recursively
         ' called only for recursive dirs, starting from level 1.
@@ -814,7 +813,7 @@ Public Class frmNewList
         If Not ContinueProcessing Then
             ' Checked after GetFiles, so a cancel still costs one directory read. Nothing is
             ' recorded for this directory.
-            Exit Function
+            Exit Sub
         End If
 
         ' Here we only deal with inner files,
@@ -858,7 +857,7 @@ Public Class frmNewList
         Next currentDirectoryInfo
 
 
-    End Function
+    End Sub
 
 #Region "Calculate MD5 hashes from files"
     ' ===========================================================================
@@ -880,7 +879,6 @@ Public Class frmNewList
 
         Dim currentFileInfo As FileInfo                 ' Declare the current file
         Dim currentDirectoryInfo As DirectoryInfo       ' Declare the current dir
-        Dim directoryArray() As DirectoryInfo           ' Declare the current dir
 
         ' ===================================================================================
 
@@ -968,7 +966,7 @@ Public Class frmNewList
     ''' Must visit files and subdirectories in the same order as RecurseCountFiles, or the hashes
     ''' appended to arrFile land on the wrong records.
     ''' </summary>
-    Private Function RecurseCalculateChecksums(ByVal dirInfo As DirectoryInfo, ByVal dirLevel As Integer)
+    Private Sub RecurseCalculateChecksums(ByVal dirInfo As DirectoryInfo, ByVal dirLevel As Integer)
         ' searches a directory infoobject for files and hashes them
         ' and then searches for dirs to call itself recursively
         ' called only for recursive dirs, starting from level 1.
@@ -1031,7 +1029,7 @@ Public Class frmNewList
             RecurseCalculateChecksums(currentDirectoryInfo, dirLevel + 1)
         Next currentDirectoryInfo
 
-    End Function
+    End Sub
 #End Region
 
 #Region "Look for duplicates based on MD5 hashes"
