@@ -201,12 +201,12 @@ Public Class frmList
         Array.Sort(arrFile)
         CreateArrLstFile()
         If Me.totalNumberOfTrueDuplicates = 0 And Me.totalNumberOfDuplicatesWithDifferentLength = 0 Then
-            Dim tabControl3 As Object = New TabControl
+            Dim tabControl3 As New TabControl
             tabControl3.Visible = False
             Me.tabDuplicates.Parent = tabControl3
         Else
             CreateDuplicatesTab()
-            Dim tabControl2 As Object = New TabControl
+            Dim tabControl2 As New TabControl
             tabControl2.Visible = False
             ' Info is detached and reattached so it goes after the pages still in tabs.
             Me.tabInfo.Parent = tabControl2
@@ -218,7 +218,7 @@ Public Class frmList
         End If
         CreateListInfoTab()
         If Not DebuggingIsEnabled Then
-            Dim tabControl1 As Object = New TabControl
+            Dim tabControl1 As New TabControl
             tabControl1.Visible = False
             Me.tabDebugging.Parent = tabControl1
         End If
@@ -256,7 +256,7 @@ Public Class frmList
         Me.lvwListDuplicates.Items.Clear()
         If Me.DuplicateCheckRequested Then
             If Me.totalNumberOfTrueDuplicates = 0 And Me.totalNumberOfDuplicatesWithDifferentLength = 0 Then
-                Dim tabControl3 As Object = New TabControl
+                Dim tabControl3 As New TabControl
                 tabControl3.Visible = False
                 Me.tabDuplicates.Parent = tabControl3
                 Exit Sub
@@ -392,7 +392,7 @@ Public Class frmList
             If listViewItem.SubItems(0).Text.Length > 1 Then
                 If listViewItem.Checked Then
                     Me.fileName = listViewItem.SubItems(0).Text
-                    Dim thisPath As String = listViewItem.SubItems(2).Text.ToString
+                    Dim thisPath As String = listViewItem.SubItems(2).Text
                     originalFullPath = thisPath & "\" & fileName
                     If Not File.Exists(originalFullPath) Then
                         Dim message As String = fileName & " doesn't exist"
@@ -419,7 +419,7 @@ Public Class frmList
                     If listViewItem.SubItems(0).Text.Length > 1 Then
                         If listViewItem.Checked Then
                             Me.fileName = listViewItem.SubItems(0).Text
-                            Dim thisPath As String = listViewItem.SubItems(2).Text.ToString
+                            Dim thisPath As String = listViewItem.SubItems(2).Text
                             originalFullPath = thisPath & "\" & fileName
                             Me.destinationFullPath = Me.destinationPathName & "\" & fileName
                             Try
@@ -435,7 +435,7 @@ Public Class frmList
                                     Dim nakedFilename As String = fileName.Substring(0, at)
                                     Dim fileExtension As String = fileName.Substring(at + 1)
                                     While filenameExists
-                                        Me.destinationFullPath = Me.destinationPathName & "\" & nakedFilename & "-WCF" & Format(CLng(namePostfix.ToString), "000") & "." & fileExtension
+                                        Me.destinationFullPath = Me.destinationPathName & "\" & nakedFilename & "-WCF" & Format(namePostfix, "000") & "." & fileExtension
                                         If File.Exists(destinationFullPath) Then
                                             namePostfix += 1
                                         Else
@@ -525,8 +525,8 @@ Public Class frmList
     ''' the bar.
     ''' </summary>
     Private Sub InitializeExtendedStatusBar()
-        Dim sb1 As Object = New StatusBarPanel
-        Dim sb2 As Object = New StatusBarPanel
+        Dim sb1 As New StatusBarPanel
+        Dim sb2 As New StatusBarPanel
         sb1.Width = 350
         sb2.AutoSize = StatusBarPanelAutoSize.Spring
         With sbList

@@ -160,7 +160,7 @@ Public Class frmNewList
 
     Private Sub SelectDirectory_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim lDriveCount As Integer                  ' No of drivers in system
-        Dim lDriveChars() As Object                 ' Array to store drive strings
+        Dim lDriveChars() As String                 ' Array to store drive strings
         Dim DriveLetterNode As TreeNode             ' First level root
         Dim DriveNode As TreeNode                   ' Second level, sub-dir of them tree
 
@@ -189,10 +189,10 @@ Public Class frmNewList
                 ' add the text and an empty child to force the node to display
                 ' with a "plus" sign
 
-                DriveNode.Text = Environment.GetLogicalDrives()(lDriveCount)
+                DriveNode.Text = lDriveChars(lDriveCount)
                 ' Drive strings come as "C:\". The trailing "\" is dropped so FullPath's separator
                 ' does not double it.
-                DriveNode.Text = DriveNode.Text.TrimEnd(CChar("\"))
+                DriveNode.Text = DriveNode.Text.TrimEnd("\"c)
 
                 Me.dType = GetDriveType(DriveNode.Text)
                 If dType = 0 Then
@@ -292,7 +292,7 @@ Public Class frmNewList
         ' "C:\Data\". Without the backslash, "C:" names the current directory on that drive, not
         ' its root.
         Dim sPath As String = oParent.FullPath + "\"
-        sPath = sPath.TrimStart(CChar("\")).Replace("/\", "/")  ' Remove any leading "\", and the "\" after a "/" drive
+        sPath = sPath.TrimStart("\"c).Replace("/\", "/")  ' Remove any leading "\", and the "\" after a "/" drive
 
         ' now, get the directory info
         dirInfo = New DirectoryInfo(sPath)
@@ -386,7 +386,7 @@ Public Class frmNewList
             MessageBox.Show(Me, sMessage, sTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         Else
-            strTempDir = strTempDir.TrimStart(CChar("\")).Replace("/\", "/")  ' Remove any leading "\", and the "\" after a "/" drive
+            strTempDir = strTempDir.TrimStart("\"c).Replace("/\", "/")  ' Remove any leading "\", and the "\" after a "/" drive
 
             ' Check that the same folder is not being reselected
 
@@ -409,7 +409,6 @@ Public Class frmNewList
 
             ' split along "/\" separator, with no empty part for a drive root's "\" or "/".
 
-            Erase TempSplit
             TempSplit = strTempDir.Split(separators, StringSplitOptions.RemoveEmptyEntries)
 
             For Each lsvItem In lvwDirectories.Items
@@ -474,7 +473,7 @@ Public Class frmNewList
             MessageBox.Show(Me, sMessage, sTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         Else
-            strTempDir = strTempDir.TrimStart(CChar("\")).Replace("/\", "/")  ' Remove any leading "\", and the "\" after a "/" drive
+            strTempDir = strTempDir.TrimStart("\"c).Replace("/\", "/")  ' Remove any leading "\", and the "\" after a "/" drive
 
             ' Check that the same folder is not being reselected
 
@@ -494,7 +493,6 @@ Public Class frmNewList
             Dim matched As Boolean
 
             ' split along "/\" separator, with no empty part for a drive root's "\" or "/".
-            Erase TempSplit
             TempSplit = strTempDir.Split(separators, StringSplitOptions.RemoveEmptyEntries)
 
             For Each lsvItem In lvwDirectories.Items
@@ -908,7 +906,7 @@ Public Class frmNewList
                 ' lengthToCheck, which is 250001 bytes, and a 250001-byte file is hashed whole. A
                 ' file of at most lengthToCheck bytes gets 0 To Length - 1, exactly its size. A
                 ' 0-byte file gives an empty buffer and the MD5 of no input.
-                If fsInput.Length > (lengthToCheck) Then
+                If fsInput.Length > lengthToCheck Then
                     ' Only the first part of big files is hashed
                     ReDim bytearrayinput(0 To lengthToCheck)
                     debugTotalSizeOfAllMD5hashes = debugTotalSizeOfAllMD5hashes + lengthToCheck
@@ -992,7 +990,7 @@ Public Class frmNewList
 
             fsInput = New FileStream(currentFileInfo.FullName, IO.FileMode.Open, IO.FileAccess.Read)
 
-            If fsInput.Length > (lengthToCheck) Then
+            If fsInput.Length > lengthToCheck Then
                 ' Only the first part of big files is hashed
                 ReDim bytearrayinput(0 To lengthToCheck)
                 debugTotalSizeOfAllMD5hashes = debugTotalSizeOfAllMD5hashes + lengthToCheck
@@ -1534,12 +1532,11 @@ Public Class frmNewList
 
     ''' <summary>
     ''' Panel 0, 470 pixels wide, receives every status message written during a run, and panel 1
-    ''' takes the remaining width. The panels are typed Object, so Width and AutoSize are set
-    ''' through late binding.
+    ''' takes the remaining width.
     ''' </summary>
     Private Sub InitializeExtendedStatusBar()
-        Dim oldSPB As Object = New System.Windows.Forms.StatusBarPanel
-        Dim newSPB As Object = New System.Windows.Forms.StatusBarPanel
+        Dim oldSPB As New StatusBarPanel
+        Dim newSPB As New StatusBarPanel
 
         oldSPB.Width = 470
         newSPB.AutoSize = StatusBarPanelAutoSize.Spring

@@ -12,14 +12,12 @@ Module modSettings
     ''' nested control is added to the same table.
     ''' </summary>
     Public Sub BuildHashTable(ByVal myControl As Control, Optional ByVal isInit As Boolean = True)
-        Dim tvRoot As Control
         If isInit Then
             If flOptions Is Nothing Then
                 flOptions = New Hashtable(myControl.Controls.Count)
             End If
             flOptions.Clear()
         End If
-        tvRoot = New Control
         If myControl Is Nothing Then
             Exit Sub
         End If
@@ -92,7 +90,6 @@ Module modSettings
         Dim obj As Object
         Dim i As Integer
         Dim sType As String
-        Dim bIsChecked As Boolean
         If me1 Is Nothing Then
             Exit Sub
         End If
@@ -114,8 +111,7 @@ Module modSettings
                     Case "System.Windows.Forms.Label"
                         RSet(obj.name, obj.text)
                     Case "System.Windows.Forms.RadioButton"
-                        bIsChecked = obj.checked
-                        If bIsChecked Then
+                        If obj.checked Then
                             RSet(obj.name, "1")
                         Else
                             RSet(obj.name, "0")
