@@ -139,7 +139,7 @@ Public Class frmList
     Private directoryString As String
     Private arrCounter As Integer
     Public FBDSelectedPath As String
-    Public movingPicturesCounter As Integer
+    Public movedFilesCounter As Integer
     Public sbList As ExtendedStatusBar = New ExtendedStatusBar
 
     Public Sub New()
@@ -238,8 +238,8 @@ Public Class frmList
         While arrFileIndex < arrFile.Length
             inline = arrFile(arrFileIndex)
             nameSplit = inline.Split(fieldDelimiter)
-            Dim femaleIntValue As Integer = CInt(nameSplit(4))
-            arrlstFile.Add(arrFileIndex.ToString() & fldDelim & femaleIntValue.ToString)
+            Dim recordNumber As Integer = CInt(nameSplit(4))
+            arrlstFile.Add(arrFileIndex.ToString() & fldDelim & recordNumber.ToString)
             arrFileIndex += 1
         End While
         arrlstFile.TrimToSize()
@@ -372,7 +372,7 @@ Public Class frmList
     ''' </summary>
     Private Sub MoveTheFiles()
         Me.sbList.Panels(0).Text = ""
-        Me.movingPicturesCounter = 0
+        Me.movedFilesCounter = 0
         Dim actionIsOK As Boolean = True
         Dim originalFullPath As String
 
@@ -443,9 +443,9 @@ Public Class frmList
                                         End If
                                     End While
                                 End If
-                                Me.sbList.Panels(0).Text = "Moving file " & (Me.movingPicturesCounter + 1).ToString
+                                Me.sbList.Panels(0).Text = "Moving file " & (Me.movedFilesCounter + 1).ToString
                                 File.Move(originalFullPath, Me.destinationFullPath)
-                                Me.movingPicturesCounter += 1
+                                Me.movedFilesCounter += 1
                             Catch ex As Exception
                                 Dim message As String = "Can't move file " & fileName & " - System Message :" & ex.Message
                                 Dim caption As String = "User action"
@@ -454,10 +454,10 @@ Public Class frmList
                         End If
                     End If
                 Next
-                If checkCount = 1 And Me.movingPicturesCounter = 1 Then
+                If checkCount = 1 And Me.movedFilesCounter = 1 Then
                     Me.sbList.Panels(0).Text = Me.fileName & " moved to " & Me.destinationPathName
                 Else
-                    Me.sbList.Panels(0).Text = Me.movingPicturesCounter.ToString & " files moved to " & Me.destinationPathName
+                    Me.sbList.Panels(0).Text = Me.movedFilesCounter.ToString & " files moved to " & Me.destinationPathName
                 End If
 
             End If
@@ -525,13 +525,13 @@ Public Class frmList
     ''' the bar.
     ''' </summary>
     Private Sub InitializeExtendedStatusBar()
-        Dim sb1 As New StatusBarPanel
-        Dim sb2 As New StatusBarPanel
-        sb1.Width = 350
-        sb2.AutoSize = StatusBarPanelAutoSize.Spring
+        Dim textPanel As New StatusBarPanel
+        Dim progressPanel As New StatusBarPanel
+        textPanel.Width = 350
+        progressPanel.AutoSize = StatusBarPanelAutoSize.Spring
         With sbList
-            .Panels.Add(sb1)
-            .Panels.Add(sb2)
+            .Panels.Add(textPanel)
+            .Panels.Add(progressPanel)
             .ShowPanels = True
             .setProgressBar = 1
             .progressBar.Minimum = 0

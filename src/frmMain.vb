@@ -142,7 +142,7 @@ Public Class frmMain
         frm.Show()
     End Sub
 
-    Private Sub miMainAbout_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles miMainAbout.Click
+    Private Sub miMainAbout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miMainAbout.Click
         Dim AboutDialog As New frmAbout
         Try
             AboutDialog.ShowDialog(Me)

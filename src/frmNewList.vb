@@ -158,10 +158,10 @@ Public Class frmNewList
     ' ===========================================================================
     Private Declare Function GetDriveType Lib "kernel32" Alias "GetDriveTypeA" (ByVal nDrive As String) As Integer
 
-    Private Sub SelectDirectory_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmNewList_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim lDriveCount As Integer                  ' No of drivers in system
         Dim lDriveChars() As String                 ' Array to store drive strings
-        Dim DriveLetterNode As TreeNode             ' First level root
+        Dim RootNode As TreeNode                    ' First level root
         Dim DriveNode As TreeNode                   ' Second level, sub-dir of them tree
 
         Try
@@ -169,15 +169,15 @@ Public Class frmNewList
             lDriveChars = Environment.GetLogicalDrives
 
             ' create the root node and add it to the TreeView
-            DriveLetterNode = New TreeNode
+            RootNode = New TreeNode
             ' Empty root text keeps the root out of paths. It also makes every FullPath below
             ' start with "\", which is trimmed wherever a path is built.
-            DriveLetterNode.Text = ""
-            DriveLetterNode.ImageIndex = 4
-            DriveLetterNode.SelectedImageIndex = 4
+            RootNode.Text = ""
+            RootNode.ImageIndex = 4
+            RootNode.SelectedImageIndex = 4
 
             ' add the root node to the TreeView
-            trvDirectory.Nodes.Add(DriveLetterNode)
+            trvDirectory.Nodes.Add(RootNode)
 
             ' add each driver letter to the tree
             For lDriveCount = 0 To lDriveChars.Length - 1
@@ -231,7 +231,7 @@ Public Class frmNewList
             Next lDriveCount                   'Increment counter
 
             ' expand the root node
-            DriveLetterNode.Expand()
+            RootNode.Expand()
 
         Catch ex As Exception
             ' End terminates the application at once.
@@ -1535,13 +1535,13 @@ Public Class frmNewList
     ''' takes the remaining width.
     ''' </summary>
     Private Sub InitializeExtendedStatusBar()
-        Dim oldSPB As New StatusBarPanel
-        Dim newSPB As New StatusBarPanel
+        Dim textPanel As New StatusBarPanel
+        Dim progressPanel As New StatusBarPanel
 
-        oldSPB.Width = 470
-        newSPB.AutoSize = StatusBarPanelAutoSize.Spring
-        sbNewList.Panels.Add(oldSPB)
-        sbNewList.Panels.Add(newSPB)
+        textPanel.Width = 470
+        progressPanel.AutoSize = StatusBarPanelAutoSize.Spring
+        sbNewList.Panels.Add(textPanel)
+        sbNewList.Panels.Add(progressPanel)
         sbNewList.ShowPanels = True
         sbNewList.setProgressBar = 1
         sbNewList.progressBar.Minimum = 0

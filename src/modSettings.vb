@@ -65,19 +65,19 @@ Module modSettings
         Catch exx As Exception
         End Try
     End Sub
-    Public Sub LoadControls(ByVal me1 As Control)
-        Dim s1 As String
-        Dim s2 As String
+    Public Sub LoadControls(ByVal myControl As Control)
+        Dim controlName As String
+        Dim controlValue As String
         Dim obj As Control
         ' The file holds pairs of lines: a control name, then its value. A file with an odd number
         ' of lines fails on the second read of the last pair.
         While Not EOF(FileNo)
             Try
-                s1 = LInput(FileNo, "Error - Cannot read another line from file ")
+                controlName = LInput(FileNo, "Error - Cannot read another line from file ")
                 ' A name with no matching control gives Nothing, and SetProperty ignores Nothing.
-                obj = flOptions(s1)
-                s2 = LInput(FileNo, "Error - Cannot read another line from file ").Replace(vbFormFeed, vbCr).Replace(vbVerticalTab, vbLf)
-                SetProperty(obj, s2)
+                obj = flOptions(controlName)
+                controlValue = LInput(FileNo, "Error - Cannot read another line from file ").Replace(vbFormFeed, vbCr).Replace(vbVerticalTab, vbLf)
+                SetProperty(obj, controlValue)
             Catch ex As Exception
                 ' The file is closed before rethrowing, so a failed load does not leave the shared
                 ' handle open.
@@ -86,21 +86,21 @@ Module modSettings
             End Try
         End While
     End Sub
-    Public Sub SaveControls(ByVal me1 As Windows.Forms.Control)
+    Public Sub SaveControls(ByVal myControl As Windows.Forms.Control)
         Dim obj As Object
         Dim i As Integer
         Dim sType As String
-        If me1 Is Nothing Then
+        If myControl Is Nothing Then
             Exit Sub
         End If
-        If me1.Controls Is Nothing Then
+        If myControl.Controls Is Nothing Then
             Exit Sub
         End If
-        If me1.Controls.Count <= 0 Then
+        If myControl.Controls.Count <= 0 Then
             Exit Sub
         End If
-        For i = 0 To me1.Controls.Count - 1
-            obj = me1.Controls.Item(i)
+        For i = 0 To myControl.Controls.Count - 1
+            obj = myControl.Controls.Item(i)
             Try
                 sType = obj.GetType.ToString
                 Select Case sType
@@ -127,7 +127,7 @@ Module modSettings
             End Try
             ' This recurses into every control, whatever its type, so controls inside containers
             ' are saved too.
-            SaveControls(me1.Controls.Item(i))
+            SaveControls(myControl.Controls.Item(i))
         Next
     End Sub
     Public Sub SaveSettings(ByVal Cntl As Control, ByVal File As String)
